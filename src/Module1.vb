@@ -4,35 +4,12 @@ Imports Microsoft.VisualBasic.Compatibility.VB6.FixedLengthString
 
 Module Module1
 
-    '//==========================================================================
-    '//  API関数
-    '//--------------------------------------------------------------------------
-    Public Declare Function GetPrivateProfileInt Lib "kernel32" Alias "GetPrivateProfileIntA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal nDefault As Integer, ByVal lpFileName As String) As Integer
-    ''' <summary>
-    ''' The A alias marshals strings as ANSI. The API writes into lpReturnedString, so pass a string
-    ''' already at least nSize characters long.
-    ''' </summary>
-    Public Declare Function GetPrivateProfileString Lib "KERNEL32.DLL" Alias "GetPrivateProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-    Public Declare Function WritePrivateProfileString Lib "KERNEL32.DLL" Alias "WritePrivateProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
-    Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
-    ''' <summary>
-    ''' The caller must set Length to the structure size before the call; 44 bytes here (three
-    ''' Integers, two 8-byte points, one 16-byte RECT).
-    ''' </summary>
-    Public Declare Function GetWindowPlacement Lib "user32" (ByVal hwnd As Integer, ByRef lpwndpl As WINDOWPLACEMENT) As Integer
-    Public Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
-    Public Declare Function GetClientRect Lib "user32" (ByVal hwnd As Integer, ByRef lpRect As RECT) As Integer
-    ''' <summary>
-    ''' lParam is ByRef, so a pointer to an Integer is passed and the callee may write it.
-    ''' </summary>
-    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Integer) As Integer
-    Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
-
     Public Const CB_GETITEMHEIGHT As Short = 340
     ''' <summary>
     ''' With this flag SetWindowPos ignores X and Y and changes only the size.
     ''' </summary>
     Public Const SWP_NOMOVE As Short = 2
+    Public Const SW_SHOWNORMAL As Short = 1
 
     Public g_lngSort As Integer
     Public g_lngSpace As Integer

@@ -32,7 +32,7 @@
     Public WithEvents _cmdPoListExe_0 As System.Windows.Forms.Button
     Public WithEvents _cmdPoListRef_0 As System.Windows.Forms.Button
     Public WithEvents _txtPoList_0 As System.Windows.Forms.TextBox
-    Public WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    Public WithEvents WebBrowser1 As MSHTML.WebBrowser
     Public WithEvents _optChoice_1 As System.Windows.Forms.RadioButton
     Public WithEvents lblState As System.Windows.Forms.Label
     Public WithEvents lblResult As System.Windows.Forms.Label
@@ -66,7 +66,7 @@
         Me._cmdPoListExe_0 = New System.Windows.Forms.Button
         Me._cmdPoListRef_0 = New System.Windows.Forms.Button
         Me._txtPoList_0 = New System.Windows.Forms.TextBox
-        Me.WebBrowser1 = New System.Windows.Forms.WebBrowser
+        Me.WebBrowser1 = New MSHTML.WebBrowser
         Me._optChoice_1 = New System.Windows.Forms.RadioButton
         Me.lblState = New System.Windows.Forms.Label
         Me.lblResult = New System.Windows.Forms.Label
@@ -160,6 +160,7 @@
         ' _txtPoList_1
         '
         Me._txtPoList_1.AcceptsReturn = True
+        Me._txtPoList_1.AllowDrop = True
         Me._txtPoList_1.BackColor = System.Drawing.SystemColors.Window
         Me._txtPoList_1.Cursor = System.Windows.Forms.Cursors.IBeam
         Me._txtPoList_1.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
@@ -275,6 +276,7 @@
         ' _txtPoList_0
         '
         Me._txtPoList_0.AcceptsReturn = True
+        Me._txtPoList_0.AllowDrop = True
         Me._txtPoList_0.BackColor = System.Drawing.SystemColors.Window
         Me._txtPoList_0.Cursor = System.Windows.Forms.Cursors.IBeam
         Me._txtPoList_0.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))

@@ -247,14 +247,20 @@ PoListRef_ERROR:
     End Sub
 
     '▲PO馬一覧テキスト場所　D&Dイベント
-    Private Sub txtPoList_OLEDragDrop(ByRef index As Short, ByRef Data As Object, ByRef Effect As Integer, ByRef Button As Short, ByRef Shift As Short, ByRef X As Single, ByRef Y As Single)
+    Private Sub txtPoList_OLEDragDrop(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.DragEventArgs) Handles txtPoList.DragDrop
+        Dim index As Short = txtPoList.GetIndex(eventSender)
 
         On Error GoTo PoListD_ERROR
 
-        txtPoList(index).Text = Data.Files(1)
+        ' The first dropped file; a drop without files ends in the handler and changes nothing.
+        txtPoList(index).Text = eventArgs.Data.GetData(DataFormats.FileDrop)(0)
         Exit Sub
 
 PoListD_ERROR:
+    End Sub
+
+    Private Sub txtPoList_DragEnter(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.DragEventArgs) Handles txtPoList.DragEnter
+        If eventArgs.Data.GetDataPresent(DataFormats.FileDrop) Then eventArgs.Effect = DragDropEffects.Copy
     End Sub
 
     '▲PO馬一覧テキスト場所　表示ボタンクリック
@@ -575,8 +581,8 @@ PickUp_END:
 
 SiteMapParse_END:
         ' COM wrappers are released on every exit from the parse.
-        If objElement2 IsNot Nothing Then Marshal.ReleaseComObject(objElement2)
-        If objAllElements IsNot Nothing Then Marshal.ReleaseComObject(objAllElements)
+        If objElement2 IsNot Nothing AndAlso Marshal.IsComObject(objElement2) Then Marshal.ReleaseComObject(objElement2)
+        If objAllElements IsNot Nothing AndAlso Marshal.IsComObject(objAllElements) Then Marshal.ReleaseComObject(objAllElements)
 
         Return blnSiteMadeParse
 
@@ -778,8 +784,8 @@ SiteMapParse_ERROR:
         EntryTop_Parse = True
 
 EntryTopParse_END:
-        If objTdElement IsNot Nothing Then Marshal.ReleaseComObject(objTdElement)
-        If objAllTdElement IsNot Nothing Then Marshal.ReleaseComObject(objAllTdElement)
+        If objTdElement IsNot Nothing AndAlso Marshal.IsComObject(objTdElement) Then Marshal.ReleaseComObject(objTdElement)
+        If objAllTdElement IsNot Nothing AndAlso Marshal.IsComObject(objAllTdElement) Then Marshal.ReleaseComObject(objAllTdElement)
         Exit Function
 
 EntryTopParse_ERROR:
@@ -1066,12 +1072,12 @@ EntryTopParse_ERROR:
         Entry_Parse = True
 
 EntryParse_END:
-        If objTdElement IsNot Nothing Then Marshal.ReleaseComObject(objTdElement)
-        If objAllTdElement IsNot Nothing Then Marshal.ReleaseComObject(objAllTdElement)
-        If objTrElement IsNot Nothing Then Marshal.ReleaseComObject(objTrElement)
-        If objTBodyElement IsNot Nothing Then Marshal.ReleaseComObject(objTBodyElement)
-        If objTableElement IsNot Nothing Then Marshal.ReleaseComObject(objTableElement)
-        If objAllTableElement IsNot Nothing Then Marshal.ReleaseComObject(objAllTableElement)
+        If objTdElement IsNot Nothing AndAlso Marshal.IsComObject(objTdElement) Then Marshal.ReleaseComObject(objTdElement)
+        If objAllTdElement IsNot Nothing AndAlso Marshal.IsComObject(objAllTdElement) Then Marshal.ReleaseComObject(objAllTdElement)
+        If objTrElement IsNot Nothing AndAlso Marshal.IsComObject(objTrElement) Then Marshal.ReleaseComObject(objTrElement)
+        If objTBodyElement IsNot Nothing AndAlso Marshal.IsComObject(objTBodyElement) Then Marshal.ReleaseComObject(objTBodyElement)
+        If objTableElement IsNot Nothing AndAlso Marshal.IsComObject(objTableElement) Then Marshal.ReleaseComObject(objTableElement)
+        If objAllTableElement IsNot Nothing AndAlso Marshal.IsComObject(objAllTableElement) Then Marshal.ReleaseComObject(objAllTableElement)
         Exit Function
 
 EntryParse_ERROR:
@@ -1541,11 +1547,11 @@ EntryParse_ERROR:
                     GoTo ErrorPageCheck_END
                 End If
 
-                If InStr(objElement.innerHTML, "strong") > 0 Then
+                If InStr(1, objElement.innerHTML, "strong", CompareMethod.Text) > 0 Then
 
                     strBackup = objElement.innerText
                     Error_Output(strBackup & "です。最初からやり直してください。", "エラーページチェック処理")
-                    blnErrorPageCheck = True
+                    blnErrorPageCheck = False
                     GoTo ErrorPageCheck_END
                 End If
 
@@ -1557,8 +1563,8 @@ EntryParse_ERROR:
         blnErrorPageCheck = True
 
 ErrorPageCheck_END:
-        If objElement IsNot Nothing Then Marshal.ReleaseComObject(objElement)
-        If objAllElements IsNot Nothing Then Marshal.ReleaseComObject(objAllElements)
+        If objElement IsNot Nothing AndAlso Marshal.IsComObject(objElement) Then Marshal.ReleaseComObject(objElement)
+        If objAllElements IsNot Nothing AndAlso Marshal.IsComObject(objAllElements) Then Marshal.ReleaseComObject(objAllElements)
         Return blnErrorPageCheck
 
     End Function
