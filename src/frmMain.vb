@@ -1594,6 +1594,8 @@ ErrorPageCheck_END:
         If Shift = 2 And KeyCode = Asc("A") Then
             txtPickList.SelectionStart = 0
             txtPickList.SelectionLength = Len(txtPickList.Text)
+            ' Handled here, so the text box's own Ctrl+A (Mono's clears a whole selection) leaves it.
+            eventArgs.Handled = True
         End If
 
     End Sub

@@ -103,13 +103,16 @@ Public Class WindowTests
     Public Sub CtrlA_SelectsTheWholeResult()
         WithWindow(Nothing,
             Sub(form)
-                form.txtPickList.Text = "line one" & vbCrLf & "line two"
-                ' The key reaches the box's KeyDown as the window gets it; Ctrl+Shift+A selects nothing.
-                Dim keyDown As MethodInfo = GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance)
-                keyDown.Invoke(form.txtPickList, {New KeyEventArgs(Keys.A Or Keys.Control Or Keys.Shift)})
+                form.txtPickList.Text = "line one" & vbCrLf & vbCrLf & "----" & vbCrLf & vbCrLf & "line two" & vbCrLf
+                ' The keys reach the box's KeyDown as the window gets them; Ctrl+Shift+A selects nothing.
+                Dim keyDown = Sub(args As KeyEventArgs) GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form.txtPickList, {args})
+                keyDown(New KeyEventArgs(Keys.A Or Keys.Control Or Keys.Shift))
                 Assert.Equal(0, form.txtPickList.SelectionLength)
-                keyDown.Invoke(form.txtPickList, {New KeyEventArgs(Keys.A Or Keys.Control)})
+                Dim ctrlA As New KeyEventArgs(Keys.A Or Keys.Control)
+                keyDown(ctrlA)
                 Assert.Equal(form.txtPickList.Text, form.txtPickList.SelectedText)
+                ' Handled, so the box's own Ctrl+A does not take the selection back.
+                Assert.True(ctrlA.Handled)
             End Sub)
     End Sub
 
