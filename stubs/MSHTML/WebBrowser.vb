@@ -49,7 +49,8 @@ Public Class WebBrowser
                     ' The control's own error page for a site that can't be reached.
                     html = "<html><head><title>サーバーが見つかりません</title></head><body><h1>サーバーが見つかりません</h1><p>" & WebUtility.HtmlEncode(ex.Message) & "</p></body></html>"
                 End Try
-                BeginInvoke(New Action(Sub() Loaded(url, html)))
+                ' A window closed while the page loaded takes no page.
+                If Not IsDisposed Then BeginInvoke(New Action(Sub() Loaded(url, html)))
             End Sub)
     End Sub
 
