@@ -119,7 +119,7 @@ Frm_Load_ERROR:
         Dim lpDefault As String
         Dim lResult As Integer
         ' The returned value is cut at the first NUL, so only the text before it becomes the path.
-        Dim strBuff As New Compatibility.VB6.FixedLengthString(100)
+        Dim strBuff As New Compatibility.VB6.FixedLengthString(256)
         Dim strReturnedString As String
 
         lpApplicationName = "Erase"
@@ -235,6 +235,7 @@ Frm_Load_ERROR:
         strBackup = txtPoList(Index).Text
 
         ' An empty FileName after the dialog restores the previous path.
+        dlgPoListOpen.FileName = ""
         dlgPoListOpen.ShowDialog()
 
         txtPoList(Index).Text = dlgPoListOpen.FileName
@@ -573,6 +574,11 @@ PickUp_END:
                 End If
 
             Next i
+
+            If g_strEntryAction = "" Then
+                Error_Output("競走馬登録/抹消一覧のリンクが見つかりません。", "サイトマップ解析処理")
+                GoTo SiteMapParse_END
+            End If
 
             If Not EntryTop_Load() Then GoTo SiteMapParse_END
 
@@ -1223,6 +1229,7 @@ EntryParse_ERROR:
                         Timer_Wait()
                         If (g_bolStop) Then
                             Error_Output("抹消チェックを中止しました。", "抹消チェック処理")
+                            Entry_Check = False
                             Exit Function
                         End If
                     End If
@@ -1628,6 +1635,9 @@ ErrorPageCheck_END:
 
     '▼終了時Ini設定値保存
     Private Sub frmMain_FormClosed(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+
+        ' A search still running stops with the window.
+        g_bolStop = True
 
         ' Errors while saving settings are ignored, so closing always completes.
         On Error GoTo IniDataSet_ERROR

@@ -20,7 +20,8 @@ Friend Module Harness
             Sub()
                 Dim form As New frmMain()
                 Try
-                    form.Show()
+                    ' The start shows no box.
+                    Assert.Empty(Boxes(AddressOf form.Show))
                     Application.DoEvents()
                     test(form)
                 Catch ex As Exception
@@ -30,8 +31,9 @@ Friend Module Harness
                 End Try
             End Sub)
         worker.SetApartmentState(ApartmentState.STA)
+        worker.IsBackground = True
         worker.Start()
-        worker.Join()
+        If Not worker.Join(TimeSpan.FromMinutes(1)) Then Throw New TimeoutException("The window did not finish within a minute.")
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 

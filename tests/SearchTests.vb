@@ -165,6 +165,14 @@ Public Class SearchTests
                 Assert.False(form.IsDisposed)
                 Assert.Equal("終了", form.cmdQuit.Text)
             End Sub)
+
+        ' Closing the window stops the search too.
+        WithWindow(Settings(Both),
+            Sub(form)
+                Dim boxes As List(Of String) = Search(form, "競走馬登録／抹消一覧読み込み中", Sub() form.BeginInvoke(New Action(AddressOf form.Close)))
+                Assert.Equal({"競走馬登録／抹消一覧の読み込みを中止しました。"}, boxes)
+                Assert.True(form.IsDisposed)
+            End Sub)
     End Sub
 
 End Class

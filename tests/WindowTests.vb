@@ -3,11 +3,12 @@ Public Class WindowTests
     <Fact>
     Public Sub Start_RestoresSettingsFromIni()
         ' Section and keys in another case; PoListB, CheckBoxA and the form's Top are missing.
-        Dim ini As String = "[erase]" & vbLf & "polista=/tmp/a.txt" & vbLf & "CheckBoxB=1" & vbLf & "OptionButton=1" & vbLf & "DropDown=4" & vbLf &
+        Dim longPath As String = "/tmp/" & New String("a"c, 150) & ".txt"
+        Dim ini As String = "[erase]" & vbLf & "polista=" & longPath & vbLf & "CheckBoxB=1" & vbLf & "OptionButton=1" & vbLf & "DropDown=4" & vbLf &
             "[Form]" & vbLf & "left=1500" & vbLf & "Width=9000" & vbLf & "Height=6000" & vbLf & "WindowState=0" & vbLf
         WithWindow(ini,
             Sub(form)
-                Assert.Equal("/tmp/a.txt", form.txtPoList(0).Text)
+                Assert.Equal(longPath, form.txtPoList(0).Text)
                 Assert.Equal("", form.txtPoList(1).Text)
                 Assert.False(form.CbxPoList(0).Checked)
                 Assert.True(form.CbxPoList(1).Checked)
@@ -60,6 +61,10 @@ Public Class WindowTests
                         dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
                     End Sub)
                 Assert.Equal(list, form.txtPoList(1).Text)
+                Assert.Equal("", form.txtPoList(0).Text)
+
+                ' A cancel after that pick leaves box A as it was.
+                Boxes(AddressOf form.cmdPoListRef(0).PerformClick, Sub(dialog) dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick())
                 Assert.Equal("", form.txtPoList(0).Text)
             End Sub)
     End Sub
