@@ -76,28 +76,26 @@ Frm_Load_ERROR:
     Private Sub sCBDropDownListItem(ByRef CBControl As ComboBox, ByRef Item As Integer)
         ' Sizes the drop-down so it shows at most Item entries. The window height of a combo box
         ' includes its drop-down list.
-        Dim hlp As Integer
-        Dim r As Integer
+        Dim hwnd As Integer
+        Dim lngItemHeight As Integer
         Dim retval As Integer
         Dim cbr As Integer
         Dim cItem As Integer
         Dim rc As RECT
 
-        ' CB_GETITEMHEIGHT returns the height of one list item in pixels.
-        Const CB_GETITEMHEIGHT As Integer = &H154
-
-        hlp = CBControl.Handle.ToInt32
+        hwnd = CBControl.Handle.ToInt32
 
         cItem = CBControl.Items.Count
 
         ' Fewer items than Item shrinks the list rather than leaving blank rows.
         If cItem > Item Then cItem = Item
 
-        retval = GetClientRect(hlp, rc)
-        r = SendMessage(hlp, CB_GETITEMHEIGHT, 0, 0)
+        retval = GetClientRect(hwnd, rc)
+        ' CB_GETITEMHEIGHT returns the height of one list item in pixels.
+        lngItemHeight = SendMessage(hwnd, CB_GETITEMHEIGHT, 0, 0)
         ' Height is item height × visible items + client height + 2. For example, 12 × 10 + 16 + 2
-        ' = 138 px. Flag 2 (SWP_NOMOVE) keeps the position, and x/y are ignored.
-        cbr = SetWindowPos(hlp, 0, 0, 0, rc.Right_Renamed, r * cItem + rc.Bottom + 2, 2)
+        ' = 138 px. SWP_NOMOVE keeps the position, and x/y are ignored.
+        cbr = SetWindowPos(hwnd, 0, 0, 0, rc.Right_Renamed, lngItemHeight * cItem + rc.Bottom + 2, SWP_NOMOVE)
 
     End Sub
 
