@@ -541,8 +541,8 @@ PickUp_END:
         On Error GoTo SiteMapParse_ERROR
 
         Dim objAllElements As MSHTML.IHTMLElementCollection = Nothing
-        Dim objElement2 As MSHTML.HTMLAnchorElement = Nothing
-        Dim blnSiteMadeParse As Boolean = False
+        Dim objElement As MSHTML.HTMLAnchorElement = Nothing
+        Dim blnSiteMapParse As Boolean = False
         Dim i As Integer
 
         g_strEntryAction = ""
@@ -555,14 +555,14 @@ PickUp_END:
         Else
             For i = 0 To objAllElements.length - 1
 
-                objElement2 = objAllElements.item(i)
-                If objElement2 Is Nothing Then
+                objElement = objAllElements.item(i)
+                If objElement Is Nothing Then
                     Error_Output("Aタグ取得エラーです。", "サイトマップ解析処理")
                     GoTo SiteMapParse_END
-                ElseIf objElement2.innerText = "競走馬登録/抹消一覧" Then
+                ElseIf objElement.innerText = "競走馬登録/抹消一覧" Then
                     ' Keeps just the doAction(...) call from the link's HTML for the javascript:
                     ' navigation.
-                    g_strEntryAction = DoAction_Get((objElement2.outerHTML))
+                    g_strEntryAction = DoAction_Get((objElement.outerHTML))
                 End If
 
                 Timer_Wait()
@@ -580,15 +580,15 @@ PickUp_END:
 
             If Not EntryTop_Load() Then GoTo SiteMapParse_END
 
-            blnSiteMadeParse = True
+            blnSiteMapParse = True
         End If
 
 SiteMapParse_END:
         ' COM wrappers are released on every exit from the parse.
-        If objElement2 IsNot Nothing AndAlso Marshal.IsComObject(objElement2) Then Marshal.ReleaseComObject(objElement2)
+        If objElement IsNot Nothing AndAlso Marshal.IsComObject(objElement) Then Marshal.ReleaseComObject(objElement)
         If objAllElements IsNot Nothing AndAlso Marshal.IsComObject(objAllElements) Then Marshal.ReleaseComObject(objAllElements)
 
-        Return blnSiteMadeParse
+        Return blnSiteMapParse
 
 SiteMapParse_ERROR:
         Error_Output("サイトマップ解析エラーです。", "サイトマップ解析処理")
@@ -1208,7 +1208,7 @@ EntryParse_ERROR:
         End If
 
         Dim u As Integer
-        Dim strSplit As String
+        Dim strResultLine As String
         ' Builds each checked list's text block using that list's own column widths.
         For u = 0 To UBound(g_typDraftArray)
 
@@ -1216,8 +1216,8 @@ EntryParse_ERROR:
 
                 For i = 0 To UBound(g_typDraftArray(u).typResultArray)
 
-                    strSplit = ResultLine_Get(g_typDraftArray(u).typResultArray(i), g_typDraftArray(u).lngOwnerNameMax, g_typDraftArray(u).lngFatherNameMax)
-                    g_typDraftArray(u).strResultText = g_typDraftArray(u).strResultText & strSplit & vbCrLf
+                    strResultLine = ResultLine_Get(g_typDraftArray(u).typResultArray(i), g_typDraftArray(u).lngOwnerNameMax, g_typDraftArray(u).lngFatherNameMax)
+                    g_typDraftArray(u).strResultText = g_typDraftArray(u).strResultText & strResultLine & vbCrLf
 
                     lngCounter = lngCounter + 1
 
@@ -1353,16 +1353,16 @@ EntryParse_ERROR:
     ''' one result row.
     ''' </summary>
     Private Function ResultType_Get(ByRef datDate As Date, ByRef typOwner As OWNER, ByRef typHorse As HORSE) As RESULT
-        Dim rInitialize As RESULT
+        Dim typResult As RESULT
 
-        rInitialize.datDate = datDate
-        rInitialize.strOwnerName = typOwner.strOwnerName
-        rInitialize.strHorseName = typHorse.strHorseName
-        rInitialize.strFatherName = typHorse.strFatherName
-        rInitialize.strMotherName = typHorse.strMotherName
-        rInitialize.strStableName = typHorse.strStableName
+        typResult.datDate = datDate
+        typResult.strOwnerName = typOwner.strOwnerName
+        typResult.strHorseName = typHorse.strHorseName
+        typResult.strFatherName = typHorse.strFatherName
+        typResult.strMotherName = typHorse.strMotherName
+        typResult.strStableName = typHorse.strStableName
 
-        Return rInitialize
+        Return typResult
     End Function
 
     ''' <summary>
@@ -1375,11 +1375,11 @@ EntryParse_ERROR:
         Dim horseName As String
         Dim fatherName As String
         Dim stableName As String
-        Dim dateText As String
+        Dim lineText As String
 
         ResultLine_Get = ""
         horseName = ""
-        dateText = ""
+        lineText = ""
 
         ownerName = typResult.strOwnerName
         horseName = typResult.strHorseName
@@ -1390,15 +1390,15 @@ EntryParse_ERROR:
             Space_Pad(ownerName, horseName, fatherName, stableName, lngOwnerNameMax, lngFatherNameMax)
         End If
 
-        dateText = VB6.Format(typResult.datDate, "yyyy/mm/dd") & "抹消 "
-        dateText = dateText & ownerName & " "
-        dateText = dateText & horseName & " "
-        dateText = dateText & stableName & " "
-        dateText = dateText & fatherName & " "
+        lineText = VB6.Format(typResult.datDate, "yyyy/mm/dd") & "抹消 "
+        lineText = lineText & ownerName & " "
+        lineText = lineText & horseName & " "
+        lineText = lineText & stableName & " "
+        lineText = lineText & fatherName & " "
         ' The dam name is the last column and is never padded.
-        dateText = dateText & typResult.strMotherName
+        lineText = lineText & typResult.strMotherName
 
-        ResultLine_Get = dateText
+        ResultLine_Get = lineText
 
     End Function
 
