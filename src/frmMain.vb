@@ -1164,17 +1164,14 @@ EntryParse_ERROR:
     Private Function Split_Get(ByRef strSource As String, ByRef strDelimiter As String, ByVal lngIndex As Integer) As String
 
         '■変数宣言
-        Dim strBackup As String
         Dim strResult() As String
 
         '■初期化
         Split_Get = ""
-        strBackup = ""
 
         '■メイン処理
         strResult = Split(strSource, strDelimiter)
-        strBackup = strResult(lngIndex)
-        Return strBackup
+        Return strResult(lngIndex)
 
     End Function
 
@@ -1576,10 +1573,8 @@ ErrorPageCheck_END:
 
     Private Sub WebBrowser1_ProgressChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.WebBrowserProgressChangedEventArgs) Handles WebBrowser1.ProgressChanged
         Dim lngProgress As Integer
-        Dim lngMax As Integer
 
         lngProgress = eventArgs.CurrentProgress
-        lngMax = eventArgs.MaximumProgress
 
         ' WebBrowser reports CurrentProgress -1 when the download has finished. The polling loops
         ' wait for this flag.
