@@ -399,7 +399,7 @@ PickUp_END:
         Dim strOwnerName As String
 
         ' One file number serves both lists. Each file is closed before the next one is opened.
-        Dim freeIndex As Integer = FreeFile()
+        Dim lngFileNumber As Integer = FreeFile()
 
         ' Index i of g_typDraftArray pairs with CbxPoList(i) and txtPoList(i), which exist only
         ' for 0 (A) and 1 (B).
@@ -423,12 +423,12 @@ PickUp_END:
                     Exit Function
                 End If
 
-                FileOpen(freeIndex, g_typDraftArray(i).strListPath, OpenMode.Input)
+                FileOpen(lngFileNumber, g_typDraftArray(i).strListPath, OpenMode.Input)
                 j = 0
 
-                Do While EOF(freeIndex) = False
+                Do While EOF(lngFileNumber) = False
                     strBackup = ""
-                    strBackup = LineInput(freeIndex)
+                    strBackup = LineInput(lngFileNumber)
 
                     ' Only lines containing a comma are used; other lines are skipped. The split
                     ' is at the first comma, so an owner name may itself contain commas.
@@ -458,7 +458,7 @@ PickUp_END:
                         End If
                     End If
                 Loop
-                FileClose(freeIndex)
+                FileClose(lngFileNumber)
 
                 ' A checked list needs at least one "horse,owner" line. FileClose already ran, so
                 ' the file is not left open.
@@ -937,11 +937,11 @@ EntryTopParse_ERROR:
         Dim objTrElement As MSHTML.HTMLTableRow = Nothing
         Dim objAllTdElement As MSHTML.IHTMLElementCollection = Nothing
         Dim objTdElement As MSHTML.HTMLTableCell = Nothing
-        Dim lngChangeNumber As Integer
+        Dim lngHorseCounter As Integer
         Dim strBackup As String
 
         Entry_Parse = False
-        lngChangeNumber = 0
+        lngHorseCounter = 0
 
         objAllTableElement = WebBrowser1.Document.DomDocument.getElementsByTagName("table")
         If objAllTableElement.length = 0 Then
@@ -988,7 +988,7 @@ EntryTopParse_ERROR:
 
                     ' The horse array grows per row, and the bolHorse flag marks it for
                     ' Array_Erase.
-                    ReDim Preserve g_typEntryArray(lngIndex).typHorseArray(lngChangeNumber)
+                    ReDim Preserve g_typEntryArray(lngIndex).typHorseArray(lngHorseCounter)
                     g_typMalloc.bolHorse = True
 
                     '馬名
@@ -1002,7 +1002,7 @@ EntryTopParse_ERROR:
                     If strBackup = "" Then
                         GoTo EntryParse_END
                     Else
-                        g_typEntryArray(lngIndex).typHorseArray(lngChangeNumber).strHorseName = strBackup
+                        g_typEntryArray(lngIndex).typHorseArray(lngHorseCounter).strHorseName = strBackup
                     End If
 
                     Timer_Wait()
@@ -1024,7 +1024,7 @@ EntryTopParse_ERROR:
                         Error_Output("TDタグ（厩舎名）取得エラーです。", "抹消一覧（" & g_typEntryArray(lngIndex).strDate & "）解析処理")
                         GoTo EntryParse_END
                     Else
-                        g_typEntryArray(lngIndex).typHorseArray(lngChangeNumber).strStableName = strBackup
+                        g_typEntryArray(lngIndex).typHorseArray(lngHorseCounter).strStableName = strBackup
                     End If
 
                     '父名・母名
@@ -1038,17 +1038,17 @@ EntryTopParse_ERROR:
                     If strBackup = "" Then
                         GoTo EntryParse_END
                     Else
-                        g_typEntryArray(lngIndex).typHorseArray(lngChangeNumber).strFatherName = strBackup
+                        g_typEntryArray(lngIndex).typHorseArray(lngHorseCounter).strFatherName = strBackup
                     End If
 
                     strBackup = MotherName_Get((objTdElement.innerHTML))
                     If strBackup = "" Then
                         GoTo EntryParse_END
                     Else
-                        g_typEntryArray(lngIndex).typHorseArray(lngChangeNumber).strMotherName = strBackup
+                        g_typEntryArray(lngIndex).typHorseArray(lngHorseCounter).strMotherName = strBackup
                     End If
 
-                    lngChangeNumber = lngChangeNumber + 1
+                    lngHorseCounter = lngHorseCounter + 1
 
                     Timer_Wait()
                     If (g_bolStop) Then
@@ -1068,7 +1068,7 @@ EntryTopParse_ERROR:
         Next i
 
         ' A successful parse must yield exactly the advertised horse count.
-        If lngChangeNumber <> g_typEntryArray(lngIndex).lngHorseNumber Then
+        If lngHorseCounter <> g_typEntryArray(lngIndex).lngHorseNumber Then
             Error_Output("データ取得件数が抹消頭数に足りません。", "抹消一覧（" & g_typEntryArray(lngIndex).strDate & "）解析処理")
             GoTo EntryParse_END
         End If
