@@ -246,7 +246,7 @@ PoListRef_ERROR:
     End Sub
 
     '▲PO馬一覧テキスト場所　D&Dイベント
-    Private Sub txtPoList_OLEDragDrop(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.DragEventArgs) Handles txtPoList.DragDrop
+    Private Sub txtPoList_DragDrop(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.DragEventArgs) Handles txtPoList.DragDrop
         Dim index As Short = txtPoList.GetIndex(eventSender)
 
         On Error GoTo PoListD_ERROR
